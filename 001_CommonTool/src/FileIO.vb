@@ -1011,7 +1011,7 @@ Public Class FileIO
             objSheet.Unprotect()
 
             'Add the template sheet to the new workbook
-            objSheet.CopyTo(objDestinationBook)
+            objSheet.CopyTo(objDestinationBook, objSheet.Name)
 
             'New workbookを保存する
             objDestinationBook.Save()
@@ -2295,7 +2295,7 @@ Public Class FileIO
 
         Try
             Using fileStream As Object = File.Open(strFileName, FileMode.Open, FileAccess.Read)
-                Using excelReader As Object = ExcelReaderFactory.CreateReader(fileStream)
+                Using excelReader As IExcelDataReader = ExcelReaderFactory.CreateReader(fileStream)
                     ReadExcelData = excelReader.AsDataSet()
                 End Using
             End Using
