@@ -15,7 +15,7 @@ Public Class OutMstDataTool
     ''' マスタ複製ユーティリティツールエラーリスト
     ''' </summary>
     ''' <remarks>DBエラー情報を出力するエラーリスト</remarks>
-    Private Shared gclsMstErrorList As CommonTool.ErrorList = New CommonTool.ErrorList
+    Private Shared gclsMstErrorList As CommonTool.LogTool = New CommonTool.LogTool
 
     ''' <summary>
     ''' マスタ複製ユーティリティツール画面初期表示処理
@@ -26,8 +26,8 @@ Public Class OutMstDataTool
     Private Sub OutMstDataTool_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         'マスタ複製ユーティリティツールエラーリストを初期化する
-        gclsMstErrorList = New CommonTool.ErrorList
-        gclsMstErrorList.InitList(ERROR_LIST_NAME)
+        gclsMstErrorList = New CommonTool.LogTool
+        gclsMstErrorList.InitLog(ERROR_LIST_NAME)
 
     End Sub
 
@@ -266,7 +266,7 @@ Public Class OutMstDataTool
             dr.Close()
 
         Catch oraExcept As OracleException
-            gclsMstErrorList.psOutputText("ドロップダウンリストの取得に失敗しました。" + oraExcept.ToString)
+            gclsMstErrorList.psLogWright_Free("ドロップダウンリストの取得に失敗しました。" + oraExcept.ToString)
             Throw oraExcept
         End Try
 
@@ -303,7 +303,7 @@ Public Class OutMstDataTool
             dr.Close()
 
         Catch oraExcept As OracleException
-            gclsMstErrorList.psOutputText("ドロップダウンリスト定義の取得に失敗しました。" + oraExcept.ToString)
+            gclsMstErrorList.psLogWright_Free("ドロップダウンリスト定義の取得に失敗しました。" + oraExcept.ToString)
             Throw oraExcept
         End Try
 
@@ -340,7 +340,7 @@ Public Class OutMstDataTool
             dr.Close()
 
         Catch oraExcept As OracleException
-            gclsMstErrorList.psOutputText("既設データの取得に失敗しました。" + oraExcept.ToString)
+            gclsMstErrorList.psLogWright_Free("既設データの取得に失敗しました。" + oraExcept.ToString)
             Throw oraExcept
         End Try
 
@@ -377,7 +377,7 @@ Public Class OutMstDataTool
             dr.Close()
 
         Catch oraExcept As OracleException
-            gclsMstErrorList.psOutputText("組合せデータの取得に失敗しました。" + oraExcept.ToString)
+            gclsMstErrorList.psLogWright_Free("組合せデータの取得に失敗しました。" + oraExcept.ToString)
             Throw oraExcept
         End Try
 
@@ -414,7 +414,7 @@ Public Class OutMstDataTool
             dr.Close()
 
         Catch oraExcept As OracleException
-            gclsMstErrorList.psOutputText("組合せデータの取得に失敗しました。" + oraExcept.ToString)
+            gclsMstErrorList.psLogWright_Free("組合せデータの取得に失敗しました。" + oraExcept.ToString)
             Throw oraExcept
         End Try
 
@@ -451,7 +451,7 @@ Public Class OutMstDataTool
             dr.Close()
 
         Catch oraExcept As OracleException
-            gclsMstErrorList.psOutputText("組合せデータの取得に失敗しました。" + oraExcept.ToString)
+            gclsMstErrorList.psLogWright_Free("組合せデータの取得に失敗しました。" + oraExcept.ToString)
             Throw oraExcept
         End Try
 
@@ -491,7 +491,7 @@ Public Class OutMstDataTool
             dr.Close()
 
         Catch oraExcept As OracleException
-            gclsMstErrorList.psOutputText("組合せデータの取得に失敗しました。" + oraExcept.ToString)
+            gclsMstErrorList.psLogWright_Free("組合せデータの取得に失敗しました。" + oraExcept.ToString)
             Throw oraExcept
         End Try
 
