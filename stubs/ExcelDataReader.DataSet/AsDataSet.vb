@@ -12,9 +12,11 @@ Public Module ExcelDataReaderExtensions
                 table.Columns.Add("Column" & i, GetType(Object))
             Next
             While reader.Read()
-                Dim values(reader.FieldCount - 1) As Object
-                reader.GetValues(values)
-                table.Rows.Add(values)
+                Dim row As DataRow = table.NewRow()
+                For i As Integer = 0 To reader.FieldCount - 1
+                    row(i) = If(reader.GetValue(i), DBNull.Value)
+                Next
+                table.Rows.Add(row)
             End While
             ds.Tables.Add(table)
         Loop While reader.NextResult()
