@@ -17,7 +17,7 @@ user=$(key UserID); export PGPASSWORD; PGPASSWORD=$(key Password)
 pg() { runuser -u postgres -- "$@"; }
 if [ "${1:-start}" = stop ]; then
   pg "$bin/pg_ctl" -D "$data" status >/dev/null 2>&1 || exit 0
-  exec pg "$bin/pg_ctl" -D "$data" -m fast -w stop
+  pg "$bin/pg_ctl" -D "$data" -m fast -w stop >/dev/null; exit
 fi
 if [ ! -f "$data/PG_VERSION" ]; then
   pg mkdir -p "$data"
