@@ -43,6 +43,7 @@ Public Class OutMstDataToolTests
             Assert.All(lines.Take(5), Sub(l) Assert.Matches("^\d{4}/\d\d/\d\d \d\d:\d\d:\d\d$", l))
             Assert.Equal(Now.ToString("yyyyMMdd"), lines(5))
             Using inner As New ZipFile(ReadEntry(dist, "MSTDATA.zip"))
+                Assert.True(inner.GetEntry("MSTDATA.xlsx").IsCrypted)
                 inner.Password = SELECTION_COM.LockZIPFilePass(Integer.Parse(lines(6)), lines(5))
                 Using book As New XLWorkbook(ReadEntry(inner, "MSTDATA.xlsx"))
                     Dim pull As IXLWorksheet = book.Worksheet("プルダウン用")
