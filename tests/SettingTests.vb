@@ -38,6 +38,7 @@ Public Class SettingTests
         Assert.True(clsDef.SetSettingData("DEF", "NODE", "SEC", "KEY", "値"))
         Assert.Equal("値", New CommonTool.ReadDataDefinition("definition.xml").GetSettingData("DEF", "NODE", "SEC", "KEY"))
         Assert.Equal("d", clsDef.GetSettingData("DEF", "NODE", "SEC", "OTHER", "d"))
+        Assert.False(clsDef.SetSettingData("DEF", "", "SEC", "KEY", "v"))
     End Sub
 
 End Class

@@ -61,13 +61,11 @@ Public Class ReadDataDefinition
         Dim blnRet as Boolean
 
         Try
-            Call clsXmlRead.WriteProfileString(strRootName, strNodeName, strSectionName, strKeyName, strSetValue)
+            blnRet = clsXmlRead.WriteProfileString(strRootName, strNodeName, strSectionName, strKeyName, strSetValue)
         Catch ex As Exception
 			blnRet = False
 			exit Function
         End Try
-
-        blnRet = True
 
 		Return blnRet
     End Function
