@@ -1629,6 +1629,9 @@ Public Class FileIO
             For row As Long = lngStartRow To lngRowCnt
                 drW = wkDt.NewRow()
                 For col As Long = lngStartCol To lngEndCol
+                    If Not IsNothing(objRange) Then
+                        Marshal.ReleaseComObject(objRange)
+                    End If
                     objRange = objExcelSheet.Cells(row, col)
                     strBuff = objRange.Text.ToString()
                     drW(col.ToString()) = strBuff
@@ -1762,6 +1765,9 @@ Public Class FileIO
             For row As Long = lngStartRow To lngRowCnt
                 drW = wkDt.NewRow()
                 For col As Long = lngStartCol To lngEndCol
+                    If Not IsNothing(objRange) Then
+                        Marshal.ReleaseComObject(objRange)
+                    End If
                     objRange = objExcelSheet.Cells(row, col)
                     strBuff = objRange.Text.ToString()
                     drW(col.ToString()) = strBuff
@@ -1885,7 +1891,9 @@ Public Class FileIO
                 wkDt.Columns.Add(col.ToString())
             Next
 
-            lngRowCnt = objSheet.LastRowUsed.RowNumber
+            If Not IsNothing(objSheet.LastRowUsed) Then
+                lngRowCnt = objSheet.LastRowUsed.RowNumber
+            End If
             If lngRowCnt > lngEndRow Then
                 lngRowCnt = lngEndRow
             End If
@@ -1967,7 +1975,9 @@ Public Class FileIO
                 wkDt.Columns.Add(col.ToString())
             Next
 
-            lngRowCnt = objSheet.LastRowUsed.RowNumber
+            If Not IsNothing(objSheet.LastRowUsed) Then
+                lngRowCnt = objSheet.LastRowUsed.RowNumber
+            End If
             If lngRowCnt > lngEndRow Then
                 lngRowCnt = lngEndRow
             End If
@@ -2068,7 +2078,9 @@ Public Class FileIO
                 wkDt.Columns.Add(col.ToString())
             Next
 
-            lngRowCnt = objSheet.LastRowUsed.RowNumber
+            If Not IsNothing(objSheet.LastRowUsed) Then
+                lngRowCnt = objSheet.LastRowUsed.RowNumber
+            End If
             If lngRowCnt > lngEndRow Then
                 lngRowCnt = lngEndRow
             End If
@@ -2180,7 +2192,9 @@ Public Class FileIO
                 wkDt.Columns.Add(col.ToString())
             Next
 
-            lngRowCnt = objSheet.LastRowUsed.RowNumber
+            If Not IsNothing(objSheet.LastRowUsed) Then
+                lngRowCnt = objSheet.LastRowUsed.RowNumber
+            End If
             If lngRowCnt > lngEndRow Then
                 lngRowCnt = lngEndRow
             End If
@@ -2250,7 +2264,9 @@ Public Class FileIO
                 wkDt.Columns.Add(col.ToString())
             Next
 
-            lngRowCnt = objSheet.LastRowUsed.RowNumber
+            If Not IsNothing(objSheet.LastRowUsed) Then
+                lngRowCnt = objSheet.LastRowUsed.RowNumber
+            End If
             If lngRowCnt > lngEndRow Then
                 lngRowCnt = lngEndRow
             End If
@@ -2390,6 +2406,9 @@ Public Class FileIO
             For row As Long = lngStartRow To lngEndRow
                 drW = wkDt.NewRow()
                 For col As Long = lngStartCol To lngEndCol
+                    If Not IsNothing(objRange) Then
+                        Marshal.ReleaseComObject(objRange)
+                    End If
                     objRange = objExcelSheet.Cells(row, col)
                     strBuff = objRange.Text.ToString()
                     drW(col.ToString()) = strBuff
@@ -2503,6 +2522,9 @@ Public Class FileIO
             For row As Long = lngStartRow To lngEndRow
                 drW = wkDt.NewRow()
                 For col As Long = lngStartCol To lngEndCol
+                    If Not IsNothing(objRange) Then
+                        Marshal.ReleaseComObject(objRange)
+                    End If
                     objRange = objExcelSheet.Cells(row, col)
                     strBuff = objRange.Text.ToString()
                     drW(col.ToString()) = strBuff
@@ -2596,7 +2618,9 @@ Public Class FileIO
                 wkDt.Columns.Add(col.ToString())
             Next
 
-            lngRowCnt = objSheet.LastRowUsed.RowNumber
+            If Not IsNothing(objSheet.LastRowUsed) Then
+                lngRowCnt = objSheet.LastRowUsed.RowNumber
+            End If
             If lngRowCnt > lngEndRow Then
                 lngRowCnt = lngEndRow
             End If
