@@ -6,7 +6,7 @@ set -eu
 here=$(cd "$(dirname "$0")" && pwd)
 run=${OUTMST_RUN:-/var/tmp/outmst-run}
 bash "$here/stubs/oracle-db.sh"
-dotnet build "$here/003_OutMstDataTool/src/OutMstDataTool.vbproj" -nologo -v q -o "$run/bin"
+dotnet build "$here/OutMstDataTool/src/OutMstDataTool.vbproj" -nologo -v q -o "$run/bin"
 [ -f "$run/setting.xml" ] || cp "$run/bin/setting.xml" "$run/"
 cd "$run"
 PATH="$here/stubs:$PATH" exec mono "$run/bin/OutMstDataTool.exe"

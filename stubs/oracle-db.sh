@@ -1,13 +1,13 @@
 #!/usr/bin/env bash
 # Stand-in for the Oracle server: a PostgreSQL 15 server on localhost, at the port, user, password
-# and database that 003_OutMstDataTool/src/setting.xml names, with 003_OutMstDataTool/db/schema.sql
+# and database that OutMstDataTool/src/setting.xml names, with OutMstDataTool/db/schema.sql
 # loaded. Run as root; the server itself runs as the postgres user. Its data folder is outside the
 # source tree (OUTMST_PGDATA, /var/tmp/outmstdata-pg by default).
 #   oracle-db.sh [start]   make the cluster when missing, start it when down, load the schema
 #   oracle-db.sh stop      stop it
 set -eu
 here=$(cd "$(dirname "$0")" && pwd)
-main=$here/../003_OutMstDataTool
+main=$here/../OutMstDataTool
 data=${OUTMST_PGDATA:-/var/tmp/outmstdata-pg}
 bin=/usr/lib/postgresql/15/bin
 key() { sed -n "s:.*<$1>\(.*\)</$1>.*:\1:p" "$main/src/setting.xml"; }
