@@ -73,7 +73,7 @@ Public Class FileIO
             If getSheetIndex(strInSheetName, objExcelBook.Sheets) > 0 Then
                 objExcelSheet = objExcelBook.Sheets(getSheetIndex(strInSheetName, objExcelBook.Sheets))
             Else
-                objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
             End If
 
             '保護解除
@@ -181,7 +181,7 @@ Public Class FileIO
             ElseIf getSheetIndex2(strInSheetName, objBook.Worksheets) = 0 Then
                 objSheet = objBook.Worksheets.ElementAtOrDefault(getSheetIndex2(strInSheetName, objBook.Worksheets))
             Else
-                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
             End If
 
             '保護解除
@@ -269,7 +269,7 @@ Public Class FileIO
             ElseIf getSheetIndex2(strInSheetName, objBook.Worksheets) = 0 Then
                 objSheet = objBook.Worksheets.ElementAtOrDefault(getSheetIndex2(strInSheetName, objBook.Worksheets))
             Else
-                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
             End If
 
             '保護解除
@@ -373,7 +373,7 @@ Public Class FileIO
             ElseIf getSheetIndex2(strInSheetName, objBook.Worksheets) = 0 Then
                 objSheet = objBook.Worksheets.ElementAtOrDefault(getSheetIndex2(strInSheetName, objBook.Worksheets))
             Else
-                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
             End If
 
             '保護解除
@@ -466,7 +466,7 @@ Public Class FileIO
             ElseIf getSheetIndex2(strInSheetName, objBook.Worksheets) = 0 Then
                 objSheet = objBook.Worksheets.ElementAtOrDefault(getSheetIndex2(strInSheetName, objBook.Worksheets))
             Else
-                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
             End If
 
             '保護解除
@@ -559,7 +559,7 @@ Public Class FileIO
             ElseIf getSheetIndex2(strInSheetName, objBook.Worksheets) = 0 Then
                 objSheet = objBook.Worksheets.ElementAtOrDefault(getSheetIndex2(strInSheetName, objBook.Worksheets))
             Else
-                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
             End If
 
             '保護解除
@@ -652,7 +652,7 @@ Public Class FileIO
             ElseIf getSheetIndex2(strInSheetName, objBook.Worksheets) = 0 Then
                 objSheet = objBook.Worksheets.ElementAtOrDefault(getSheetIndex2(strInSheetName, objBook.Worksheets))
             Else
-                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
             End If
 
             '保護解除
@@ -745,7 +745,7 @@ Public Class FileIO
             ElseIf getSheetIndex2(strInSheetName, objBook.Worksheets) = 0 Then
                 objSheet = objBook.Worksheets.ElementAtOrDefault(getSheetIndex2(strInSheetName, objBook.Worksheets))
             Else
-                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
             End If
 
             '保護解除
@@ -829,7 +829,7 @@ Public Class FileIO
             ElseIf getSheetIndex2(strInSheetName, objBook.Worksheets) = 0 Then
                 objSheet = objBook.Worksheets.ElementAtOrDefault(getSheetIndex2(strInSheetName, objBook.Worksheets))
             Else
-                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
             End If
 
             '保護解除
@@ -880,7 +880,7 @@ Public Class FileIO
             ElseIf getSheetIndex2(strInSheetName, objBook.Worksheets) = 0 Then
                 objSheet = objBook.Worksheets.ElementAtOrDefault(getSheetIndex2(strInSheetName, objBook.Worksheets))
             Else
-                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
             End If
 
             '保護解除
@@ -1004,7 +1004,7 @@ Public Class FileIO
             ElseIf getSheetIndex2(strInSheetName, objTemplateBook.Worksheets) = 0 Then
                 objSheet = objTemplateBook.Worksheets.ElementAtOrDefault(getSheetIndex2(strInSheetName, objTemplateBook.Worksheets))
             Else
-                objSheet = objTemplateBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objTemplateBook.Worksheets))
+                objSheet = objTemplateBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objTemplateBook.Worksheets))
             End If
 
             '保護解除
@@ -1061,7 +1061,7 @@ Public Class FileIO
             If getSheetIndex(strInSheetName, objExcelBook.Sheets) > 0 Then
                 objExcelSheet = objExcelBook.Sheets(getSheetIndex(strInSheetName, objExcelBook.Sheets))
             Else
-                objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
             End If
 
             '保護解除
@@ -1168,7 +1168,7 @@ Public Class FileIO
             If getSheetIndex(strInSheetName, objExcelBook.Sheets) > 0 Then
                 objExcelSheet = objExcelBook.Sheets(getSheetIndex(strInSheetName, objExcelBook.Sheets))
             Else
-                objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
             End If
 
             '保護解除
@@ -1269,7 +1269,7 @@ Public Class FileIO
             If getSheetIndex(strInSheetName, objExcelBook.Sheets) > 0 Then
                 objExcelSheet = objExcelBook.Sheets(getSheetIndex(strInSheetName, objExcelBook.Sheets))
             Else
-                objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
             End If
 
             '保護解除
@@ -1373,7 +1373,7 @@ Public Class FileIO
             If getSheetIndex(strInSheetName, objExcelBook.Sheets) > 0 Then
                 objExcelSheet = objExcelBook.Sheets(getSheetIndex(strInSheetName, objExcelBook.Sheets))
             Else
-                objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
             End If
 
             '保護解除
@@ -1481,7 +1481,7 @@ Public Class FileIO
             If getSheetIndex(strInSheetName, objExcelBook.Sheets) > 0 Then
                 objExcelSheet = objExcelBook.Sheets(getSheetIndex(strInSheetName, objExcelBook.Sheets))
             Else
-                objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
             End If
 
             '保護解除
@@ -1583,28 +1583,28 @@ Public Class FileIO
                 ElseIf getSheetIndex(SALES_LIGHT_SHEET, objExcelBook.Sheets) > 0 Then
                     objExcelSheet = objExcelBook.Sheets(getSheetIndex(SALES_LIGHT_SHEET, objExcelBook.Sheets))
                 Else
-                    objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                    objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
                 End If
             ElseIf intReadTime = 1 Then
                 If getSheetIndex(EXAM_SHEET, objExcelBook.Sheets) > 0 Then
                     objExcelSheet = objExcelBook.Sheets(getSheetIndex(EXAM_SHEET, objExcelBook.Sheets))
                 Else
-                    objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                    objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
                 End If
             ElseIf intReadTime = 2 Then
                 If getSheetIndex(BIM_COM_SHEET, objExcelBook.Sheets) > 0 Then
                     objExcelSheet = objExcelBook.Sheets(getSheetIndex(BIM_COM_SHEET, objExcelBook.Sheets))
                 Else
-                    objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                    objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
                 End If
             ElseIf intReadTime = 3 Then
                 If getSheetIndex(BIM_DETAIL_SHEET, objExcelBook.Sheets) > 0 Then
                     objExcelSheet = objExcelBook.Sheets(getSheetIndex(BIM_DETAIL_SHEET, objExcelBook.Sheets))
                 Else
-                    objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                    objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
                 End If
             Else
-                objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
             End If
 
 
@@ -1736,10 +1736,10 @@ Public Class FileIO
                 If getSheetIndex(NEW_SALES_BODY_SHEET, objExcelBook.Sheets) > 0 Then
                     objExcelSheet = objExcelBook.Sheets(getSheetIndex(NEW_SALES_BODY_SHEET, objExcelBook.Sheets))
                 Else
-                    objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                    objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
                 End If
             Else
-                objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
             End If
 
 
@@ -1873,10 +1873,10 @@ Public Class FileIO
                 If getSheetIndex2(NEW_SALES_BODY_SHEET, objBook.Worksheets) >= 0 Then
                     objSheet = objBook.Worksheets.ElementAtOrDefault(getSheetIndex2(NEW_SALES_BODY_SHEET, objBook.Worksheets))
                 Else
-                    objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                    objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
                 End If
             Else
-                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
             End If
 
 
@@ -1957,10 +1957,10 @@ Public Class FileIO
                 If getSheetIndex2(NEW_SALES_BODY_SHEET, objBook.Worksheets) >= 0 Then
                     objSheet = objBook.Worksheets.ElementAtOrDefault(getSheetIndex2(NEW_SALES_BODY_SHEET, objBook.Worksheets))
                 Else
-                    objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                    objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
                 End If
             Else
-                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
             End If
 
 
@@ -2060,10 +2060,10 @@ Public Class FileIO
                 If getSheetIndex2(NEW_SALES_BODY_SHEET, objBook.Worksheets) >= 0 Then
                     objSheet = objBook.Worksheets.ElementAtOrDefault(getSheetIndex2(NEW_SALES_BODY_SHEET, objBook.Worksheets))
                 Else
-                    objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                    objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
                 End If
             Else
-                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
             End If
 
 
@@ -2178,7 +2178,7 @@ Public Class FileIO
             If getSheetIndex2(NEW_SALES_INFO_SHEET, objBook.Worksheets) >= 0 Then
                 objSheet = objBook.Worksheets.ElementAtOrDefault(getSheetIndex2(NEW_SALES_INFO_SHEET, objBook.Worksheets))
             Else
-                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
             End If
 
             strOutSheetName = objSheet.Name
@@ -2251,7 +2251,7 @@ Public Class FileIO
             If getSheetIndex2(strSheetName, objBook.Worksheets) >= 0 Then
                 objSheet = objBook.Worksheets.ElementAtOrDefault(getSheetIndex2(strSheetName, objBook.Worksheets))
             Else
-                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
             End If
             strSheetName = objSheet.Name
             '表示データテーブル作成
@@ -2360,34 +2360,34 @@ Public Class FileIO
                 ElseIf getSheetIndex(SALES_LIGHT_SHEET, objExcelBook.Sheets) > 0 Then
                     objExcelSheet = objExcelBook.Sheets(getSheetIndex(SALES_LIGHT_SHEET, objExcelBook.Sheets))
                 Else
-                    objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                    objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
                 End If
             ElseIf intReadTime = 1 Then
                 If getSheetIndex(EXAM_SHEET, objExcelBook.Sheets) > 0 Then
                     objExcelSheet = objExcelBook.Sheets(getSheetIndex(EXAM_SHEET, objExcelBook.Sheets))
                 Else
-                    objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                    objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
                 End If
             ElseIf intReadTime = 2 Then
                 If getSheetIndex(BIM_COM_SHEET, objExcelBook.Sheets) > 0 Then
                     objExcelSheet = objExcelBook.Sheets(getSheetIndex(BIM_COM_SHEET, objExcelBook.Sheets))
                 Else
-                    objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                    objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
                 End If
             ElseIf intReadTime = 3 Then
                 If getSheetIndex(BIM_DETAIL_SHEET, objExcelBook.Sheets) > 0 Then
                     objExcelSheet = objExcelBook.Sheets(getSheetIndex(BIM_DETAIL_SHEET, objExcelBook.Sheets))
                 Else
-                    objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                    objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
                 End If
             ElseIf intReadTime = 4 Then
                 If getSheetIndex(SALES_INF_SHEET, objExcelBook.Sheets) > 0 Then
                     objExcelSheet = objExcelBook.Sheets(getSheetIndex(SALES_INF_SHEET, objExcelBook.Sheets))
                 Else
-                    objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                    objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
                 End If
             Else
-                objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
             End If
 
 
@@ -2500,10 +2500,10 @@ Public Class FileIO
                 If getSheetIndex(NEW_SALES_BODY_SHEET, objExcelBook.Sheets) > 0 Then
                     objExcelSheet = objExcelBook.Sheets(getSheetIndex(NEW_SALES_BODY_SHEET, objExcelBook.Sheets))
                 Else
-                    objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                    objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
                 End If
             Else
-                objExcelSheet = objExcelBook.Sheets(getFirtsSheetIndex(objExcelBook.Sheets))
+                objExcelSheet = objExcelBook.Sheets(getFirstSheetIndex(objExcelBook.Sheets))
             End If
 
 
@@ -2600,10 +2600,10 @@ Public Class FileIO
                 If getSheetIndex2(NEW_SALES_BODY_SHEET, objBook.Worksheets) >= 0 Then
                     objSheet = objBook.Worksheets.ElementAtOrDefault(getSheetIndex2(NEW_SALES_BODY_SHEET, objBook.Worksheets))
                 Else
-                    objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                    objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
                 End If
             Else
-                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirtsSheetIndex2(objBook.Worksheets))
+                objSheet = objBook.Worksheets.ElementAtOrDefault(getFirstSheetIndex2(objBook.Worksheets))
             End If
 
 
@@ -2681,7 +2681,7 @@ Public Class FileIO
 #End Region
 
 #Region "ブックの一番先頭シートのインデックス取得"
-    Private Function getFirtsSheetIndex(shs As Excel.Sheets) As Integer
+    Private Function getFirstSheetIndex(shs As Excel.Sheets) As Integer
 
         Dim idx As Integer = 0
         For Each itm As Excel.Worksheet In shs
@@ -2694,7 +2694,7 @@ Public Class FileIO
         Return 0
 
     End Function
-    Private Function getFirtsSheetIndex2(shs As IXLWorksheets) As Integer
+    Private Function getFirstSheetIndex2(shs As IXLWorksheets) As Integer
 
         Dim idx As Integer = 0
         For Each itm As IXLWorksheet In shs
