@@ -324,7 +324,7 @@ Public Class ComTool
 
         If objInObj.ToString.Equals("_NULL_") Then
             ' Here the marker "_NULL_" becomes "*" instead.
-            Return "*".ToString
+            Return "*"
         End If
 
         Return objInObj.ToString

@@ -2089,7 +2089,7 @@ Public Class FileIO
             For row As Integer = CType(lngStartRow, Integer) To CType(lngRowCnt, Integer)
                 drW = wkDt.NewRow()
                 For col As Integer = CType(lngStartCol, Integer) To CType(lngEndCol, Integer)
-                    objRange = CType(objSheet.Cell(row, col), IXLCell)
+                    objRange = objSheet.Cell(row, col)
                     If blnUpdateflg = True Then
                         If col = intKeyCol + lngStartCol OrElse
                             col = intRequiredCol1 + lngStartCol OrElse
@@ -2743,13 +2743,13 @@ Public Class FileIO
 
             Dim strColLetterItem3 As Integer = ColIndex - (iAlpha * 26 * 26) - (iRemainder * 26)
             If iAlpha > 0 Then
-                retLetter = CType(Chr(iAlpha + 64), String)
+                retLetter = Chr(iAlpha + 64)
             End If
             If iRemainder > 0 Then
-                retLetter = retLetter + CType(Chr(iRemainder + 64), String)
+                retLetter = retLetter + Chr(iRemainder + 64)
             End If
             If strColLetterItem3 > 0 Then
-                retLetter = retLetter + CType(Chr(strColLetterItem3 + 64), String)
+                retLetter = retLetter + Chr(strColLetterItem3 + 64)
             End If
 
         Catch ex As Exception
